@@ -19,6 +19,13 @@ Public Class Form1
     End Sub
 
     Private Sub downloader_DownloadFileCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.AsyncCompletedEventArgs) Handles downloader.DownloadFileCompleted
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            MsgBox("Es ist ein Fehler beim Herunterladen der Datei aufgetreten." & vbNewLine _
+                                              & "Wenden Sie sich bitte an VellaRen. Folgender Fehler ist aufgetreten:" _
+                                              & vbNewLine & e.Error?.Message)
+            Me.Close()
+            Exit Sub
+        End If
         Dim fertig As New ClassUnzip(MiveVo + "\Account Manager\AccountManager.zip", MiveVo + "\Account Manager")
         AddHandler fertig.UnzipFinishd, AddressOf Unziped
         fertig.UnzipNow()
@@ -72,6 +79,7 @@ Public Class Form1
             MsgBox("Es ist ein Fehler beim Herunterladen der Datei aufgetreten." & vbNewLine _
                                               & "Wenden Sie sich bitte an VellaRen. Folgender Fehler ist aufgetreten:" _
                                               & vbNewLine & ex.Message)
+            Me.Close()
         End Try
 
     End Sub

@@ -70,19 +70,32 @@ Public Class Form1Tests
         Assert.That(form1.IsDisposed, "Form2 schließt Form1 und damit das Programm")
     End Sub
 
-    <Test>
-    Public Sub MeldetFehlerWennDerUpdateServerNichtErreichbarIst()
+    ' Reaches the stand-in (http_proxy) for the version file, and a closed port for the archive.
+    Private Class ProxyOhneArchiv
+        Implements IWebProxy
+        Public Property Credentials As ICredentials Implements IWebProxy.Credentials
+        Public Function GetProxy(ziel As Uri) As Uri Implements IWebProxy.GetProxy
+            Return New Uri(If(ziel.AbsolutePath.EndsWith(".zip"), "http://127.0.0.1:9", Environment.GetEnvironmentVariable("http_proxy")))
+        End Function
+        Public Function IsBypassed(ziel As Uri) As Boolean Implements IWebProxy.IsBypassed
+            Return False
+        End Function
+    End Class
+
+    <TestCase(False, TestName:="MeldetFehlerWennDerUpdateServerNichtErreichbarIst")>
+    <TestCase(True, TestName:="MeldetFehlerWennDasPaketNichtHeruntergeladenWird")>
+    Public Sub MeldetFehlerUndSchliesst(ByVal nurDasPaketFehlt As Boolean)
         Dim proxy As IWebProxy = WebRequest.DefaultWebProxy
-        WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:9")
+        WebRequest.DefaultWebProxy = If(nurDasPaketFehlt, New ProxyOhneArchiv, New WebProxy("http://127.0.0.1:9"))
         Try
             Dim form1 As Form1 = ProgrammFormulare().Form1
             form1.Show()
-            Warten(Function() Meldungen.Count > 0)
+            Warten(Function() form1.IsDisposed)
 
             Assert.That(Meldungen, Has.One.StartsWith("Es ist ein Fehler beim Herunterladen der Datei aufgetreten."))
-            Assert.That(Directory.GetFileSystemEntries(Ziel), [Is].Empty)
-            Assert.That(form1.Visible)
-            form1.Close()
+            Assert.That(form1.IsDisposed)
+            Assert.That(Directory.GetFiles(Ziel, "*.txt"), [Is].Empty)
+            Assert.That(Application.OpenForms.OfType(Of Form2), [Is].Empty)
         Finally
             WebRequest.DefaultWebProxy = proxy
         End Try
