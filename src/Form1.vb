@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 Public Class Form1
 
 
-    Private MiveVo As String = My.Computer.FileSystem.SpecialDirectories.Temp + "\VellaRen"
+    Private VellaRenOrdner As String = My.Computer.FileSystem.SpecialDirectories.Temp + "\VellaRen"
     Public WithEvents downloader As WebClient
 
     Private Sub Download(ByVal Adresse As String, ByVal SpeicherOrt As String)
@@ -26,7 +26,7 @@ Public Class Form1
             Me.Close()
             Exit Sub
         End If
-        Dim fertig As New ClassUnzip(MiveVo + "\Account Manager\AccountManager.zip", MiveVo + "\Account Manager")
+        Dim fertig As New ClassUnzip(VellaRenOrdner + "\Account Manager\AccountManager.zip", VellaRenOrdner + "\Account Manager")
         AddHandler fertig.UnzipFinishd, AddressOf Unziped
         fertig.UnzipNow()
     End Sub
@@ -41,17 +41,17 @@ Public Class Form1
 
         Try
             With My.Computer.FileSystem
-                If Not .DirectoryExists(MiveVo) Then
-                    .CreateDirectory(MiveVo)
+                If Not .DirectoryExists(VellaRenOrdner) Then
+                    .CreateDirectory(VellaRenOrdner)
                 End If
             End With
 
             With My.Computer.FileSystem
-                If .DirectoryExists(MiveVo + "\Account Manager") Then
-                    .DeleteDirectory(MiveVo + "\Account Manager", FileIO.DeleteDirectoryOption.DeleteAllContents)
+                If .DirectoryExists(VellaRenOrdner + "\Account Manager") Then
+                    .DeleteDirectory(VellaRenOrdner + "\Account Manager", FileIO.DeleteDirectoryOption.DeleteAllContents)
                 End If
 
-                .CreateDirectory(MiveVo + "\Account Manager")
+                .CreateDirectory(VellaRenOrdner + "\Account Manager")
             End With
         Catch ex As Exception
             MsgBox("Es ist ein Fehler aufgetreten, das Zielverzeichnis für <AccountManager> konnte nicht eingerichtet werden." & vbNewLine _
@@ -70,7 +70,7 @@ Public Class Form1
                 Dim zeilen() As String = file.Split(";")
                 Label3.Text &= vbNewLine & "Es wird Version " & zeilen(0) & " von Account Manager verwendet."
                 Me.Refresh()
-                Download(zeilen(1), MiveVo + "\Account Manager\AccountManager.zip")
+                Download(zeilen(1), VellaRenOrdner + "\Account Manager\AccountManager.zip")
             Else
                 MsgBox("Es besteht keine Internetverbindung. Bitte lösen Sie das Problem und versuchen Sie es ernuet.")
                 Me.Close()
